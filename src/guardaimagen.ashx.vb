@@ -1,0 +1,37 @@
+Imports System.Web
+Imports System.IO
+Imports System.Web.Script.Serialization
+Imports System.Math
+
+Public Class guardaimagen : Implements System.Web.IHttpHandler
+    Sub ProcessRequest(ByVal context As HttpContext) Implements IHttpHandler.ProcessRequest
+        MsgBox("hola")
+        If context.Request.Files.Count > 0 Then
+
+            If context.Request.Files.Count > 0 Then
+                Dim uploadfolder As String = context.Server.MapPath("~/images/")
+                'If directory deesnt exist then create
+                If Not IO.Directory.Exists(uploadfolder) Then
+                    IO.Directory.CreateDirectory(uploadfolder)
+                End If
+                ' Get the uploaded image from the Files collection
+                Dim httpPostedFile As HttpPostedFile = context.Request.Files(0)
+                Dim filePath As String = Path.Combine(uploadfolder, Path.GetFileName(httpPostedFile.FileName))
+
+                ' Save the uplodaed file to the server
+                httpPostedFile.SaveAs(filePath)
+
+                context.Response.ContentType = "text/plain"
+                Dim serializer As New JavaScriptSerializer()
+                Dim message = New With {.name = httpPostedFile.FileName}
+                context.Response.Write(serializer.Serialize(message))
+            End If
+        End If
+    End Sub
+
+    ReadOnly Property IsReusable() As Boolean Implements IHttpHandler.IsReusable
+        Get
+            Return False
+        End Get
+    End Property
+End Class
