@@ -1,0 +1,1 @@
+<%@ WebHandler Language="VB" CodeBehind="guardaimagen.ashx.vb" Class="guardaimagen" %>
