@@ -5,7 +5,6 @@ Imports System.Math
 
 Public Class guardaimagen : Implements System.Web.IHttpHandler
     Sub ProcessRequest(ByVal context As HttpContext) Implements IHttpHandler.ProcessRequest
-        MsgBox("hola")
         If context.Request.Files.Count > 0 Then
 
             If context.Request.Files.Count > 0 Then
