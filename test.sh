@@ -9,8 +9,13 @@ check() { if [ "$2" = "$3" ]; then passed=$((passed+1)); else failed=$((failed+1
 rm -rf src/images
 printf 'GIF89a prueba' > prueba.gif
 check upload "$(curl -s -F imagen=@prueba.gif $url)" '{"name":"prueba.gif"}'
+printf 'GIF89a otra' > otra.gif
+name=$(curl -s -F 'imagen=@otra.gif;filename=prueba.gif' $url | sed 's/.*"name":"\(.*\)".*/\1/')
+cmp -s otra.gif "src/images/$name"; check renamed $? 0
 cmp -s prueba.gif src/images/prueba.gif; check saved $? 0
+printf 'texto' > nota.aspx
+check notimage "$(curl -s -o /dev/null -w '%{http_code}' -F imagen=@nota.aspx $url)" 400
 check nofile "$(curl -s -X POST $url)" ''
-rm prueba.gif
+rm prueba.gif otra.gif nota.aspx
 echo "$passed passed, $failed failed"
 [ $failed = 0 ]

@@ -15,14 +15,22 @@ Public Class guardaimagen : Implements System.Web.IHttpHandler
                 End If
                 ' Get the uploaded image from the Files collection
                 Dim httpPostedFile As HttpPostedFile = context.Request.Files(0)
+                ' Only images are saved, as other files (.aspx) would run as server code
+                Dim extension As String = Path.GetExtension(httpPostedFile.FileName).ToLowerInvariant()
+                If Array.IndexOf({".jpg", ".jpeg", ".png", ".gif", ".bmp", ".webp"}, extension) < 0 Then
+                    context.Response.StatusCode = 400
+                    Return
+                End If
                 Dim filePath As String = Path.Combine(uploadfolder, Path.GetFileName(httpPostedFile.FileName))
+                ' A name already taken gets a new one, so no image is overwritten
+                If File.Exists(filePath) Then filePath = Path.Combine(uploadfolder, Guid.NewGuid().ToString("N") & extension)
 
                 ' Save the uplodaed file to the server
                 httpPostedFile.SaveAs(filePath)
 
                 context.Response.ContentType = "text/plain"
                 Dim serializer As New JavaScriptSerializer()
-                Dim message = New With {.name = httpPostedFile.FileName}
+                Dim message = New With {.name = Path.GetFileName(filePath)}
                 context.Response.Write(serializer.Serialize(message))
             End If
         End If
